@@ -47,6 +47,9 @@ namespace Fenrelor.ServiceModel.Tests
 			string HOLA = textService.ToUpper("hola");
 			// Proves the round trip: "hola" goes out and "HOLA" comes back through the host.
 			Assert.AreEqual("HOLA", HOLA);
+			// The second host answers too, each contract at its own address.
+			IFoo foo = context.GetObject("fooServiceProxy") as IFoo;
+			Assert.AreEqual("Foo", foo.SayFoo());
 		}
 	}
 }
