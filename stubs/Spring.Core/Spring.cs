@@ -160,19 +160,17 @@ namespace Spring.Context.Support
 			if (text != null)
 			{
 				// A value's text is only taken by a type that it can be turned into, never as a plain object.
-				TypeConverter converter = TypeDescriptor.GetConverter(type);
 				if (type == typeof(Type))
 				{
 					result = Type.GetType(text, true);
+					return true;
 				}
-				else if (converter.CanConvertFrom(typeof(string)))
-				{
-					result = converter.ConvertFromInvariantString(text);
-				}
-				else
+				TypeConverter converter = TypeDescriptor.GetConverter(type);
+				if (!converter.CanConvertFrom(typeof(string)))
 				{
 					return false;
 				}
+				result = converter.ConvertFromInvariantString(text);
 				return true;
 			}
 			if (type.IsInstanceOfType(value))
