@@ -26,6 +26,8 @@ namespace NetTools
         }
         public override bool Equals(Object obj)
         {
+            if (!(obj is UrlConstruct))
+                return false;
             UrlConstruct other = (UrlConstruct)obj;
             bool ret = true;
             // String == compares contents case-sensitively, so "HTTP" and "http" differ; a null
