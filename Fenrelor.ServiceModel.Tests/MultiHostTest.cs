@@ -44,9 +44,8 @@ namespace Fenrelor.ServiceModel.Tests
 			// The proxy comes from configuration and calls the service over WCF rather than in
 			// process.
 			ITextService textService = context.GetObject("textServiceProxy") as ITextService;
-			string HOLA = textService.ToUpper("hola");
 			// Proves the round trip: "hola" goes out and "HOLA" comes back through the host.
-			Assert.AreEqual("HOLA", HOLA);
+			Assert.AreEqual("HOLA", textService.ToUpper("hola"));
 			// The second host answers too, each contract at its own address.
 			IFoo foo = context.GetObject("fooServiceProxy") as IFoo;
 			Assert.AreEqual("Foo", foo.SayFoo());

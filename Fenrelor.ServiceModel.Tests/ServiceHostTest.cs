@@ -44,8 +44,7 @@ namespace Fenrelor.ServiceModel.Tests
 			Assert.IsNotNull(serviceHost);
 			// Confirms the host built from configuration wraps TextService, not just any service
 			// type.
-			bool TypesMatch = serviceHost.Description.ServiceType.Equals(typeof(TextService));
-			Assert.IsTrue(TypesMatch);
+			Assert.IsTrue(serviceHost.Description.ServiceType.Equals(typeof(TextService)));
 		}
 
 		/// <summary>
